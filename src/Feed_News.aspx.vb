@@ -1,0 +1,237 @@
+Imports System.Drawing
+Imports System.Web.UI.WebControls
+
+Partial Public Class Feed_News
+    Inherits System.Web.UI.Page
+    Dim objDB As New POSMySQL.POSControl.CDBUtil
+    Dim objCnn As New MySql.Data.MySqlClient.MySqlConnection
+    ''' <summary>
+    ''' Starts at 0 on each request and counts data rows as they bind, so each CommandArgument is
+    ''' the row's position on the current grid page. RowCommand uses that position for both Rows and
+    ''' DataKeys, which holds only while the grid is bound once per request.
+    ''' </summary>
+    Private Index As Integer = 0
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Every handler below uses objCnn, and this Load handler runs before any control event, so
+        ' the connection must be opened here.
+        If User.Identity.IsAuthenticated <= 0 Then
+            ' A missing StaffID compares as 0, so a session without it is also redirected.
+            If Session("StaffID") <= 0 Then
+                Response.Redirect("../Logout.aspx")
+            End If
+            objCnn = objDB.EstablishConnection()
+            If Not Page.IsPostBack Then
+                ' Sections must be bound first because GetCategory filters by
+                ' ddlSection.SelectedValue, which is the placeholder's -1 on first load.
+                GetSection()
+                GetCategory()
+                ShowNews()
+            End If
+        End If
+    End Sub
+
+    Sub GetSection()
+        Dim objl As New List(Of ClsBackOffice.News_SectionData)
+        objl = ClsBackOffice.ManageBackOffice.News_ListSection(objDB, objCnn, -1)
+        ddlSection.DataTextField = "SectionTitle"
+        ddlSection.DataValueField = "SectionID"
+        ddlSection.DataSource = objl
+        ddlSection.DataBind()
+        ddlSection.Items.Insert(0, " -- Select -- ")
+        ddlSection.Items(0).Value = -1
+    End Sub
+
+    Sub GetCategory()
+        Dim objl As New List(Of ClsBackOffice.News_CategoryData)
+        objl = ClsBackOffice.ManageBackOffice.News_ListCategory(objDB, objCnn, ddlSection.SelectedValue, -1)
+        ddlCategory.DataTextField = "CategoryTitle"
+        ddlCategory.DataValueField = "CategoryID"
+        ddlCategory.DataSource = objl
+        ddlCategory.DataBind()
+        ddlCategory.Items.Insert(0, " -- Select -- ")
+        ddlCategory.Items(0).Value = -1
+    End Sub
+
+    Protected Sub ddlSection_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddlSection.SelectedIndexChanged
+        Dim objl As New List(Of ClsBackOffice.News_CategoryData)
+        ' The category list is rebuilt here, so any earlier category choice falls back to the
+        ' placeholder's -1 before the grid reloads.
+        objl = ClsBackOffice.ManageBackOffice.News_ListCategory(objDB, objCnn, ddlSection.SelectedValue, -1)
+        ddlCategory.DataTextField = "CategoryTitle"
+        ddlCategory.DataValueField = "CategoryID"
+        ddlCategory.DataSource = objl
+        ddlCategory.DataBind()
+        ddlCategory.Items.Insert(0, " -- เลือกกลุ่มข่าว -- ")
+        ddlCategory.Items(0).Value = -1
+        ShowNews()
+    End Sub
+
+    Protected Sub ddlCategory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddlCategory.SelectedIndexChanged
+        ShowNews()
+    End Sub
+
+    Protected Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Unload
+        ' Closes the connection opened in Page_Load. It runs even after the redirect ends the
+        ' response.
+        objCnn.Close()
+    End Sub
+
+    Protected Sub gvResult_PageIndexChanging(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewPageEventArgs) Handles gvResult.PageIndexChanging
+        ' The grid has no data source control, so it must be rebound by hand after changing pages.
+        gvResult.PageIndex = e.NewPageIndex
+        ShowNews()
+    End Sub
+
+    Protected Sub gvResult_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles gvResult.RowCommand
+        Dim intPrice As Integer
+        ' publishID holds the 0 or 1 published state written during binding, so the current state
+        ' travels with the row without another query.
+        Dim publish As Label = gvResult.Rows(Int32.Parse(e.CommandArgument.ToString)).Cells(0).FindControl("publishID")
+        ' The grid's data key for that row, not a price, is what the activate and delete calls
+        ' receive.
+        intPrice = CInt(gvResult.DataKeys(Int32.Parse(e.CommandArgument.ToString)).Value.ToString())
+        If e.CommandName = "CheckStatus" Then
+            ClsBackOffice.ClsNews.ActevateNews(objDB, objCnn, intPrice, publish.Text)
+            ShowNews()
+        ElseIf e.CommandName = "Deleted" Then
+            ClsBackOffice.ClsNews.DeletedNews(objDB, objCnn, intPrice)
+            ShowNews()
+        End If
+    End Sub
+
+    Protected Sub gvResult_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles gvResult.RowDataBound
+        If (e.Row.RowType = DataControlRowType.DataRow) Then
+            Dim ApproveByStaffName As Label
+            Dim lblStatus As Label
+            Dim lbtnUnApprove As LinkButton
+            Dim lbtnApprove As LinkButton
+            Dim calcBy As Label
+            Dim dtApprove As DataTable
+            Dim an As Integer = 0
+            Dim InsertStaffID As Integer
+            Dim results As Label
+            lblStatus = CType(e.Row.Cells(0).FindControl("StatusView"), Label)
+            lbtnApprove = CType(e.Row.Cells(0).FindControl("lnkpublish"), LinkButton)
+            lbtnUnApprove = CType(e.Row.Cells(0).FindControl("lnkDeleted"), LinkButton)
+            ApproveByStaffName = CType(e.Row.Cells(0).FindControl("InsertBy"), Label)
+            calcBy = CType(e.Row.Cells(0).FindControl("publishID"), Label)
+            results = CType(e.Row.Cells(0).FindControl("finishpublished"), Label)
+
+            ' A null end date means the item never expires, so only the published flag decides the
+            ' buttons.
+            If IsDBNull(DataBinder.Eval(e.Row.DataItem, "finishpublished")) Then 'Finish
+                If Not (IsDBNull(DataBinder.Eval(e.Row.DataItem, "published"))) Then
+                    an = CInt(DataBinder.Eval(e.Row.DataItem, "published"))
+                    If an = 0 Then
+                        lblStatus.Text = "<img alt=""Enable"" src=""../Images/crossbl.gif"" />"
+                        lbtnApprove.Text = "Enable"
+                        lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to use.')")
+                        lbtnApprove.CommandArgument = Index.ToString
+                        calcBy.Text = 0
+                    Else
+                        lblStatus.Text = "<img alt=""Disable"" src=""../Images/checkbl.gif"" />"
+                        lbtnApprove.Text = "Disable"
+                        lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to disable.')")
+                        lbtnApprove.CommandArgument = Index.ToString
+                        calcBy.Text = 1
+                    End If
+                End If
+            Else
+                If IsDate(DataBinder.Eval(e.Row.DataItem, "finishpublished")) Then
+                    Dim ResDay As Date = CDate(DataBinder.Eval(e.Row.DataItem, "finishpublished"))
+                    ' A date equal to Nothing is Date.MinValue, which is treated the same as
+                    ' having no end date.
+                    If ResDay = Nothing Then
+                        results.Text = "-"
+                        an = CInt(DataBinder.Eval(e.Row.DataItem, "published"))
+                        If an = 0 Then
+                            lblStatus.Text = "<img alt=""Enable"" src=""../Images/crossbl.gif"" />"
+                            lbtnApprove.Text = "Enable"
+                            lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to use')")
+                            lbtnApprove.CommandArgument = Index.ToString
+                            calcBy.Text = 0
+                        Else
+                            lblStatus.Text = "<img alt=""Disable"" src=""../Images/checkbl.gif"" />"
+                            lbtnApprove.Text = "Disable"
+                            lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to disable')")
+                            lbtnApprove.CommandArgument = Index.ToString
+                            calcBy.Text = 1
+                        End If
+                    ElseIf ResDay < Today.Date Then
+                        ' Expired rows get no CommandArgument and a disabled button, so they
+                        ' cannot be toggled from here.
+                        lblStatus.Text = "Expired"
+                        lblStatus.ForeColor = System.Drawing.Color.Red
+                        lbtnApprove.Text = "-"
+                        lbtnApprove.Enabled = False
+                    Else
+                        an = CInt(DataBinder.Eval(e.Row.DataItem, "published"))
+                        If an = 0 Then
+                            lblStatus.Text = "<img alt=""Enable"" src=""../Images/crossbl.gif"" />"
+                            lbtnApprove.Text = "Enable"
+                            lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('You want to publish')")
+                            lbtnApprove.CommandArgument = Index.ToString
+                            calcBy.Text = 0
+                        Else
+                            lblStatus.Text = "<img alt=""Disable"" src=""../Images/checkbl.gif"" />"
+                            lbtnApprove.Text = "Disable"
+                            lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to disable.')")
+                            lbtnApprove.CommandArgument = Index.ToString
+                            calcBy.Text = 1
+                        End If
+                    End If
+                End If
+            End If
+            ' Delete is offered on every row, expired or not.
+            lbtnUnApprove.Attributes.Add("onclick", "javascript:return confirm('You want to delete.')")
+            lbtnUnApprove.CommandArgument = Index.ToString
+
+            ' A null InsertStaffID becomes 0, and the row still runs one staff query.
+            InsertStaffID = 0
+            If Not (IsDBNull(DataBinder.Eval(e.Row.DataItem, "InsertStaffID"))) Then
+                InsertStaffID = CInt(DataBinder.Eval(e.Row.DataItem, "InsertStaffID"))
+            End If
+            dtApprove = ClsBackOffice.ClsNews.GetStaff(objDB, objCnn, InsertStaffID)
+            dtApprove.TableName = "Staff"
+            ' With no matching staff the name is left blank instead of failing on Rows(0).
+            If dtApprove.Rows.Count > 0 Then
+                ApproveByStaffName.Text = dtApprove.Rows(0)("StaffName")
+            Else
+                ApproveByStaffName.Text = ""
+            End If
+
+            Index = Index + 1
+        End If
+    End Sub
+
+    Protected Sub ddlActivated_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddlActivated.SelectedIndexChanged
+        ShowNews()
+    End Sub
+
+    Private Sub ShowNoResultFound(ByVal source As List(Of ClsBackOffice.News_ContentData), ByVal gv As GridView)
+        gv.DataSource = source
+        gv.DataBind()
+        Dim TotalColumns As Integer = gv.Columns.Count
+        gv.Rows(0).Cells.Clear()
+        gv.Rows(0).Cells.Add(New TableCell)
+        gv.Rows(0).Cells(0).ColumnSpan = TotalColumns
+        gv.Rows(0).Cells(0).HorizontalAlign = HorizontalAlign.Center
+        gv.Rows(0).Cells(0).ForeColor = Drawing.Color.Red
+        gv.Rows(0).Cells(0).Text = "No Data."
+    End Sub
+
+    Sub ShowNews()
+        Dim objl As New List(Of ClsBackOffice.News_ContentData)
+        objl = ClsBackOffice.ManageBackOffice.News_ListContent(objDB, objCnn, ddlSection.SelectedValue, ddlCategory.SelectedValue, ddlActivated.SelectedValue, -1, -1)
+        ' Both branches bind the same way; an empty list just shows the grid's own empty state.
+        If objl.Count > 0 Then
+            gvResult.DataSource = objl
+            gvResult.DataBind()
+        Else
+            gvResult.DataSource = objl
+            gvResult.DataBind()
+        End If
+    End Sub
+
+End Class
