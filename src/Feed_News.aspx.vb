@@ -85,6 +85,8 @@ Partial Public Class Feed_News
 
     Protected Sub gvResult_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles gvResult.RowCommand
         Dim intPrice As Integer
+        ' Pager links raise RowCommand too, with a page number as argument; PageIndexChanging handles them.
+        If e.CommandName = "Page" Then Exit Sub
         ' publishID holds the 0 or 1 published state written during binding, so the current state
         ' travels with the row without another query.
         Dim publish As Label = gvResult.Rows(Int32.Parse(e.CommandArgument.ToString)).Cells(0).FindControl("publishID")
