@@ -41,7 +41,7 @@ Public Class PageTests
         Dim html = Page.PostBack("ddlCategory", value:="2")
         Assert.Contains("Open final", html)
         Assert.DoesNotContain("Stocks up", html)
-        html = Page.PostBack("ddlCategory", value:="-1")
+        Page.PostBack("ddlCategory", value:="-1")
         html = Page.PostBack("ddlActivated", value:="1")
         Assert.Contains("Stocks up", html)
         Assert.Contains("Cup final", html)
