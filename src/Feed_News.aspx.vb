@@ -84,123 +84,121 @@ Partial Public Class Feed_News
     End Sub
 
     Protected Sub gvResult_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles gvResult.RowCommand
-        Dim intPrice As Integer
+        Dim intNewsID As Integer
         ' Pager links raise RowCommand too, with a page number as argument; PageIndexChanging handles them.
         If e.CommandName = "Page" Then Exit Sub
         ' publishID holds the 0 or 1 published state written during binding, so the current state
         ' travels with the row without another query.
         Dim publish As Label = gvResult.Rows(Int32.Parse(e.CommandArgument.ToString)).Cells(0).FindControl("publishID")
-        ' The grid's data key for that row, not a price, is what the activate and delete calls
-        ' receive.
-        intPrice = CInt(gvResult.DataKeys(Int32.Parse(e.CommandArgument.ToString)).Value.ToString())
+        intNewsID = CInt(gvResult.DataKeys(Int32.Parse(e.CommandArgument.ToString)).Value)
         If e.CommandName = "CheckStatus" Then
-            ClsBackOffice.ClsNews.ActevateNews(objDB, objCnn, intPrice, publish.Text)
+            ClsBackOffice.ClsNews.ActevateNews(objDB, objCnn, intNewsID, publish.Text)
             ShowNews()
         ElseIf e.CommandName = "Deleted" Then
-            ClsBackOffice.ClsNews.DeletedNews(objDB, objCnn, intPrice)
+            ClsBackOffice.ClsNews.DeletedNews(objDB, objCnn, intNewsID)
             ShowNews()
         End If
     End Sub
 
     Protected Sub gvResult_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles gvResult.RowDataBound
         If (e.Row.RowType = DataControlRowType.DataRow) Then
-            Dim ApproveByStaffName As Label
+            Dim InsertByStaffName As Label
             Dim lblStatus As Label
-            Dim lbtnUnApprove As LinkButton
-            Dim lbtnApprove As LinkButton
-            Dim calcBy As Label
-            Dim dtApprove As DataTable
-            Dim an As Integer = 0
+            Dim lbtnDeleted As LinkButton
+            Dim lbtnPublish As LinkButton
+            Dim publish As Label
+            Dim dtStaff As DataTable
+            Dim intPublished As Integer = 0
             Dim InsertStaffID As Integer
-            Dim results As Label
+            Dim lblFinishPublished As Label
             lblStatus = CType(e.Row.Cells(0).FindControl("StatusView"), Label)
-            lbtnApprove = CType(e.Row.Cells(0).FindControl("lnkpublish"), LinkButton)
-            lbtnUnApprove = CType(e.Row.Cells(0).FindControl("lnkDeleted"), LinkButton)
-            ApproveByStaffName = CType(e.Row.Cells(0).FindControl("InsertBy"), Label)
-            calcBy = CType(e.Row.Cells(0).FindControl("publishID"), Label)
-            results = CType(e.Row.Cells(0).FindControl("finishpublished"), Label)
+            lbtnPublish = CType(e.Row.Cells(0).FindControl("lnkpublish"), LinkButton)
+            lbtnDeleted = CType(e.Row.Cells(0).FindControl("lnkDeleted"), LinkButton)
+            InsertByStaffName = CType(e.Row.Cells(0).FindControl("InsertBy"), Label)
+            publish = CType(e.Row.Cells(0).FindControl("publishID"), Label)
+            lblFinishPublished = CType(e.Row.Cells(0).FindControl("finishpublished"), Label)
 
             ' A null end date means the item never expires, so only the published flag decides the
             ' buttons.
             If IsDBNull(DataBinder.Eval(e.Row.DataItem, "finishpublished")) Then 'Finish
                 If Not (IsDBNull(DataBinder.Eval(e.Row.DataItem, "published"))) Then
-                    an = CInt(DataBinder.Eval(e.Row.DataItem, "published"))
-                    If an = 0 Then
+                    intPublished = CInt(DataBinder.Eval(e.Row.DataItem, "published"))
+                    If intPublished = 0 Then
                         lblStatus.Text = "<img alt=""Enable"" src=""../Images/crossbl.gif"" />"
-                        lbtnApprove.Text = "Enable"
-                        lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to use.')")
-                        lbtnApprove.CommandArgument = Index.ToString
-                        calcBy.Text = 0
+                        lbtnPublish.Text = "Enable"
+                        lbtnPublish.Attributes.Add("onclick", "javascript:return confirm('Do you want to use.')")
+                        lbtnPublish.CommandArgument = Index.ToString
+                        publish.Text = 0
                     Else
                         lblStatus.Text = "<img alt=""Disable"" src=""../Images/checkbl.gif"" />"
-                        lbtnApprove.Text = "Disable"
-                        lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to disable.')")
-                        lbtnApprove.CommandArgument = Index.ToString
-                        calcBy.Text = 1
+                        lbtnPublish.Text = "Disable"
+                        lbtnPublish.Attributes.Add("onclick", "javascript:return confirm('Do you want to disable.')")
+                        lbtnPublish.CommandArgument = Index.ToString
+                        publish.Text = 1
                     End If
                 End If
             Else
                 If IsDate(DataBinder.Eval(e.Row.DataItem, "finishpublished")) Then
-                    Dim ResDay As Date = CDate(DataBinder.Eval(e.Row.DataItem, "finishpublished"))
+                    Dim FinishDay As Date = CDate(DataBinder.Eval(e.Row.DataItem, "finishpublished"))
                     ' A date equal to Nothing is Date.MinValue, which is treated the same as
                     ' having no end date.
-                    If ResDay = Nothing Then
-                        results.Text = "-"
-                        an = CInt(DataBinder.Eval(e.Row.DataItem, "published"))
-                        If an = 0 Then
+                    If FinishDay = Nothing Then
+                        lblFinishPublished.Text = "-"
+                        intPublished = CInt(DataBinder.Eval(e.Row.DataItem, "published"))
+                        If intPublished = 0 Then
                             lblStatus.Text = "<img alt=""Enable"" src=""../Images/crossbl.gif"" />"
-                            lbtnApprove.Text = "Enable"
-                            lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to use')")
-                            lbtnApprove.CommandArgument = Index.ToString
-                            calcBy.Text = 0
+                            lbtnPublish.Text = "Enable"
+                            lbtnPublish.Attributes.Add("onclick", "javascript:return confirm('Do you want to use')")
+                            lbtnPublish.CommandArgument = Index.ToString
+                            publish.Text = 0
                         Else
                             lblStatus.Text = "<img alt=""Disable"" src=""../Images/checkbl.gif"" />"
-                            lbtnApprove.Text = "Disable"
-                            lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to disable')")
-                            lbtnApprove.CommandArgument = Index.ToString
-                            calcBy.Text = 1
+                            lbtnPublish.Text = "Disable"
+                            lbtnPublish.Attributes.Add("onclick", "javascript:return confirm('Do you want to disable')")
+                            lbtnPublish.CommandArgument = Index.ToString
+                            publish.Text = 1
                         End If
-                    ElseIf ResDay < Today.Date Then
+                    ElseIf FinishDay < Today.Date Then
                         ' Expired rows get no CommandArgument and a disabled button, so they
                         ' cannot be toggled from here.
                         lblStatus.Text = "Expired"
                         lblStatus.ForeColor = System.Drawing.Color.Red
-                        lbtnApprove.Text = "-"
-                        lbtnApprove.Enabled = False
+                        lbtnPublish.Text = "-"
+                        lbtnPublish.Enabled = False
                     Else
-                        an = CInt(DataBinder.Eval(e.Row.DataItem, "published"))
-                        If an = 0 Then
+                        intPublished = CInt(DataBinder.Eval(e.Row.DataItem, "published"))
+                        If intPublished = 0 Then
                             lblStatus.Text = "<img alt=""Enable"" src=""../Images/crossbl.gif"" />"
-                            lbtnApprove.Text = "Enable"
-                            lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('You want to publish')")
-                            lbtnApprove.CommandArgument = Index.ToString
-                            calcBy.Text = 0
+                            lbtnPublish.Text = "Enable"
+                            lbtnPublish.Attributes.Add("onclick", "javascript:return confirm('You want to publish')")
+                            lbtnPublish.CommandArgument = Index.ToString
+                            publish.Text = 0
                         Else
                             lblStatus.Text = "<img alt=""Disable"" src=""../Images/checkbl.gif"" />"
-                            lbtnApprove.Text = "Disable"
-                            lbtnApprove.Attributes.Add("onclick", "javascript:return confirm('Do you want to disable.')")
-                            lbtnApprove.CommandArgument = Index.ToString
-                            calcBy.Text = 1
+                            lbtnPublish.Text = "Disable"
+                            lbtnPublish.Attributes.Add("onclick", "javascript:return confirm('Do you want to disable.')")
+                            lbtnPublish.CommandArgument = Index.ToString
+                            publish.Text = 1
                         End If
                     End If
                 End If
             End If
             ' Delete is offered on every row, expired or not.
-            lbtnUnApprove.Attributes.Add("onclick", "javascript:return confirm('You want to delete.')")
-            lbtnUnApprove.CommandArgument = Index.ToString
+            lbtnDeleted.Attributes.Add("onclick", "javascript:return confirm('You want to delete.')")
+            lbtnDeleted.CommandArgument = Index.ToString
 
             ' A null InsertStaffID becomes 0, and the row still runs one staff query.
             InsertStaffID = 0
             If Not (IsDBNull(DataBinder.Eval(e.Row.DataItem, "InsertStaffID"))) Then
                 InsertStaffID = CInt(DataBinder.Eval(e.Row.DataItem, "InsertStaffID"))
             End If
-            dtApprove = ClsBackOffice.ClsNews.GetStaff(objDB, objCnn, InsertStaffID)
-            dtApprove.TableName = "Staff"
+            dtStaff = ClsBackOffice.ClsNews.GetStaff(objDB, objCnn, InsertStaffID)
+            dtStaff.TableName = "Staff"
             ' With no matching staff the name is left blank instead of failing on Rows(0).
-            If dtApprove.Rows.Count > 0 Then
-                ApproveByStaffName.Text = dtApprove.Rows(0)("StaffName")
+            If dtStaff.Rows.Count > 0 Then
+                InsertByStaffName.Text = dtStaff.Rows(0)("StaffName")
             Else
-                ApproveByStaffName.Text = ""
+                InsertByStaffName.Text = ""
             End If
 
             Index = Index + 1
